@@ -582,7 +582,7 @@ Public Class ConnMOM200
     Private Sub ConnMOM200_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Closing this form ends the whole application.
-        Application.Exit()
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
     End Sub
 #End Region
 
