@@ -276,7 +276,7 @@ Public Class ConnMOM200
             If Arr_receive(index) = 1 Then
                 outFile.WriteLine(Value_11.ToString & "u")
             Else
-                outFile.WriteLine(Int((Value_11) / 100).ToString & "." & (Value_11 Mod 100).ToString & "m")
+                outFile.WriteLine(Int((Value_11) / 100).ToString & "." & (Value_11 Mod 100).ToString("00") & "m")
             End If
             i = i + 2
 
@@ -390,7 +390,7 @@ Public Class ConnMOM200
             If Arr_receive(index) = 1 Then
                 outFile.WriteLine(recValue.ToString & "u")
             Else
-                outFile.WriteLine(Int((recValue) / 100).ToString & "." & (recValue Mod 100).ToString & "m")
+                outFile.WriteLine(Int((recValue) / 100).ToString & "." & (recValue Mod 100).ToString("00") & "m")
             End If
             i = i + 2
 
@@ -432,7 +432,7 @@ Public Class ConnMOM200
                     i = i + 2
                 Else
                     Value_11 = Arr_receive(i) * 256 + Arr_receive(i + 1)
-                    outFile.WriteLine(Int(Value_11 / 100).ToString & "." & (Value_11 Mod 100).ToString)
+                    outFile.WriteLine(Int(Value_11 / 100).ToString & "." & (Value_11 Mod 100).ToString("00"))
                     i = i + 2
                 End If
             Next
