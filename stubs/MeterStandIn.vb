@@ -45,13 +45,18 @@ Module MeterStandIn
         Loop
     End Sub
 
-    Function IsWellFormed(request As Byte()) As Boolean
+    ''' <summary>XOR of the bytes from the command (index 5) to index last.</summary>
+    Function Checksum(frame As IList(Of Byte), last As Integer) As Byte
         Dim sum As Byte = 0
-        For i = 5 To request.Length - 3
-            sum = sum Xor request(i)
+        For i = 5 To last
+            sum = sum Xor frame(i)
         Next
+        Return sum
+    End Function
+
+    Function IsWellFormed(request As Byte()) As Boolean
         Return request(1) = Meter AndAlso request(4) = PcID AndAlso
-            request(request.Length - 2) = sum AndAlso request(request.Length - 1) = Terminator
+            request(request.Length - 2) = Checksum(request, request.Length - 3) AndAlso request(request.Length - 1) = Terminator
     End Function
 
     ''' <summary>The reply to a well-formed request, or Nothing for a command the meter does not know.</summary>
@@ -76,11 +81,7 @@ Module MeterStandIn
     Function Frame(command As Byte, payload As Byte()) As Byte()
         Dim f As New List(Of Byte) From {Header, PcID, 0, 0, Meter, command, 0}
         f.AddRange(payload)
-        Dim sum As Byte = 0
-        For i = 5 To f.Count - 1
-            sum = sum Xor f(i)
-        Next
-        f.Add(sum)
+        f.Add(Checksum(f, f.Count - 1))
         f.Add(Terminator)
         f(2) = CByte(f.Count Mod 256)
         f(3) = CByte(f.Count \ 256)
