@@ -51,28 +51,28 @@ Public Class ConnMOM200
     ''' 300 ms pass with no new byte. It only waits and never reads.
     ''' </summary>
     Private Sub Waite_Receive_SBytes(ByRef FrameReceiveTime As Integer)
-        Dim ts As Double = Now.TimeOfDay.TotalMilliseconds
+        Dim ts As Double = Date.UtcNow.Ticks / TimeSpan.TicksPerMillisecond
 
         Do
             ' Nine bytes is the shortest frame.
             If SP.BytesToRead >= 9 Then Exit Do
-        Loop Until Now.TimeOfDay.TotalMilliseconds - ts >= FrameReceiveTime
+        Loop Until Date.UtcNow.Ticks / TimeSpan.TicksPerMillisecond - ts >= FrameReceiveTime
 
         If SP.BytesToRead >= 9 Then
 
             ' Each time the pending count grows the 300 ms window restarts, so a long reply is
             ' complete before the caller reads it.
-            ts = Now.TimeOfDay.TotalMilliseconds
+            ts = Date.UtcNow.Ticks / TimeSpan.TicksPerMillisecond
             Dim max_bytes As Integer = 0, bytes As Integer
             Do
                 bytes = SP.BytesToRead
                 'کل بایتهایی که قبلا خوانده نشده را می خواند
                 If bytes > max_bytes Then
                     max_bytes = bytes
-                    ts = Now.TimeOfDay.TotalMilliseconds
+                    ts = Date.UtcNow.Ticks / TimeSpan.TicksPerMillisecond
                     'بازه زمانی لازم برای خواندن بایتها را تنظیم می کند
                 End If
-            Loop Until Now.TimeOfDay.TotalMilliseconds - ts >= 300
+            Loop Until Date.UtcNow.Ticks / TimeSpan.TicksPerMillisecond - ts >= 300
         End If
 
 
