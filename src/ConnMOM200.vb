@@ -315,7 +315,7 @@ Public Class ConnMOM200
         Dim recValue As Integer
         Dim index As Integer = 0
         Dim rec_lenPos As Integer = 0, Value_11 As Integer = 0
-        Dim SampleCurves_lenPos As Integer = 0
+        Dim SampleCurves_len As Integer = 0
         Dim folderPath As String = Application.ExecutablePath.Substring(0, Application.ExecutablePath.Length - "MOM200PlusCommands.exe".Length)
         Dim fileName = folderPath & "CurveFile_" & Format(Now.Year, "0000") & Format(Now.Month, "00") & Format(Now.Day, "00") & "_" & Format(Now.Hour, "00") & Format(Now.Minute, "00") & Format(Now.Second, "00") & ".txt"
         'declaing and creating file
@@ -402,7 +402,7 @@ Public Class ConnMOM200
 
             ' This is the length field the counting loop above walked; it sets how many samples
             ' follow Row.
-            SampleCurves_lenPos = Arr_receive(i) * 256 + Arr_receive(i + 1)
+            SampleCurves_len = Arr_receive(i) * 256 + Arr_receive(i + 1)
             i = i + 2
 
             outFile.Write("site= ")
@@ -425,7 +425,7 @@ Public Class ConnMOM200
             outFile.WriteLine("SampleCurves= ")
             ' The sample count comes from the same length field: (78 - 58) / 2 = 10 samples, each
             ' high byte first.
-            For byteNum = 1 To (SampleCurves_lenPos - ConstantPartLen) / 2
+            For byteNum = 1 To (SampleCurves_len - ConstantPartLen) / 2
                 If Arr_receive(index) = 1 Then
                     Value_11 = Arr_receive(i) * 256 + Arr_receive(i + 1)
                     outFile.WriteLine(Value_11.ToString)
