@@ -209,7 +209,7 @@ Public Class ConnMOM200
         Dim Rec_len As Integer
         Dim i As Integer, j As Integer
         Dim Row As Integer
-        Dim index As Integer = 0, Value_11 As Integer = 0
+        Dim index As Integer = 0, recValue As Integer = 0
         ' The folder is found by cutting the executable's file name off its full path, which works
         ' only while the file is named MOM200PlusCommands.exe.
         Dim folderPath As String = Application.ExecutablePath.Substring(0, Application.ExecutablePath.Length - "MOM200PlusCommands.exe".Length)
@@ -252,39 +252,39 @@ Public Class ConnMOM200
             i = i + 1
             i = i + 1
             outFile.Write("curr_set= ")
-            Value_11 = Arr_receive(i) * 256 + Arr_receive(i + 1)
+            recValue = Arr_receive(i) * 256 + Arr_receive(i + 1)
             ' The raw value is divided by 10. Example: 125 prints 12.5A.
-            outFile.WriteLine((Value_11 / 10).ToString & "A")
+            outFile.WriteLine((recValue / 10).ToString & "A")
             i = i + 2
 
             outFile.Write("volt_mean= ")
-            Value_11 = Arr_receive(i) * 256 + Arr_receive(i + 1)
+            recValue = Arr_receive(i) * 256 + Arr_receive(i + 1)
             If Arr_receive(index) = 1 Then
-                outFile.WriteLine(Int((Value_11) / 10).ToString & "." & (Value_11 Mod 10).ToString & "mV")
+                outFile.WriteLine(Int((recValue) / 10).ToString & "." & (recValue Mod 10).ToString & "mV")
             Else
-                outFile.WriteLine(Value_11.ToString & "mV")
+                outFile.WriteLine(recValue.ToString & "mV")
             End If
             i = i + 2
 
             outFile.Write("curr_mean= ")
-            Value_11 = Arr_receive(i) * 256 + Arr_receive(i + 1)
-            outFile.WriteLine(Int((Value_11) / 10).ToString & "." & (Value_11 Mod 10).ToString & "A")
+            recValue = Arr_receive(i) * 256 + Arr_receive(i + 1)
+            outFile.WriteLine(Int((recValue) / 10).ToString & "." & (recValue Mod 10).ToString & "A")
             i = i + 2
 
             outFile.Write("ohm= ")
-            Value_11 = Arr_receive(i) * 256 + Arr_receive(i + 1)
+            recValue = Arr_receive(i) * 256 + Arr_receive(i + 1)
             If Arr_receive(index) = 1 Then
-                outFile.WriteLine(Value_11.ToString & "u")
+                outFile.WriteLine(recValue.ToString & "u")
             Else
-                outFile.WriteLine(Int((Value_11) / 100).ToString & "." & (Value_11 Mod 100).ToString("00") & "m")
+                outFile.WriteLine(Int((recValue) / 100).ToString & "." & (recValue Mod 100).ToString("00") & "m")
             End If
             i = i + 2
 
             outFile.Write("run_time= ")
             ' The raw value is divided by 100 and rounded to a whole number. Example: 1234 prints
             ' 12s.
-            Value_11 = CInt((Arr_receive(i) * 256 + Arr_receive(i + 1)) / 100)
-            outFile.WriteLine(Value_11.ToString & "s")
+            recValue = CInt((Arr_receive(i) * 256 + Arr_receive(i + 1)) / 100)
+            outFile.WriteLine(recValue.ToString & "s")
             i = i + 2
             i = i + 2
             outFile.Write("site= ")
@@ -314,7 +314,7 @@ Public Class ConnMOM200
         Dim Row As Integer = 0
         Dim recValue As Integer
         Dim index As Integer = 0
-        Dim rec_lenPos As Integer = 0, Value_11 As Integer = 0
+        Dim rec_lenPos As Integer = 0, sampleValue As Integer = 0
         Dim SampleCurves_len As Integer = 0
         Dim folderPath As String = Application.ExecutablePath.Substring(0, Application.ExecutablePath.Length - "MOM200PlusCommands.exe".Length)
         Dim fileName = folderPath & "CurveFile_" & Format(Now.Year, "0000") & Format(Now.Month, "00") & Format(Now.Day, "00") & "_" & Format(Now.Hour, "00") & Format(Now.Minute, "00") & Format(Now.Second, "00") & ".txt"
@@ -427,12 +427,12 @@ Public Class ConnMOM200
             ' high byte first.
             For byteNum = 1 To (SampleCurves_len - ConstantPartLen) / 2
                 If Arr_receive(index) = 1 Then
-                    Value_11 = Arr_receive(i) * 256 + Arr_receive(i + 1)
-                    outFile.WriteLine(Value_11.ToString)
+                    sampleValue = Arr_receive(i) * 256 + Arr_receive(i + 1)
+                    outFile.WriteLine(sampleValue.ToString)
                     i = i + 2
                 Else
-                    Value_11 = Arr_receive(i) * 256 + Arr_receive(i + 1)
-                    outFile.WriteLine(Int(Value_11 / 100).ToString & "." & (Value_11 Mod 100).ToString("00"))
+                    sampleValue = Arr_receive(i) * 256 + Arr_receive(i + 1)
+                    outFile.WriteLine(Int(sampleValue / 100).ToString & "." & (sampleValue Mod 100).ToString("00"))
                     i = i + 2
                 End If
             Next
