@@ -586,7 +586,7 @@ Public Class ConnMOM200
     End Sub
 #End Region
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ConnMOM200_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         'adding items to combo ports
         Dim i As Integer
         i = 1
