@@ -83,7 +83,7 @@ Public Class ConnMOM200
     'sending command for receving number of values or curve recs
     Private Sub Num_of_OHMRecs(ByVal command As Integer, ByRef Number_of_OHMrecs As Integer)
 
-        Dim Arr_len As Integer = 11
+        Dim Arr_Recv_len As Integer = 11
         Dim FrameSend_len As Integer = 9
         Dim CheckSum As Integer
         Dim count As Integer
@@ -109,12 +109,12 @@ Public Class ConnMOM200
         Waite_Receive_SBytes(2000)
 
         'check receiving data
-        If SP.BytesToRead >= Arr_len Then
+        If SP.BytesToRead >= Arr_Recv_len Then
             'Redim arr_receive
             ReDim Arr_receive(SP.BytesToRead)
             ' The checks below use fixed offsets, so the reply must begin at the first byte read.
             SP.Read(Arr_receive, 0, SP.BytesToRead)
-            If Arr_receive(0) = Header And Arr_receive(1) = PcID And Arr_receive(2) = Arr_len Mod 256 And Arr_receive(3) = Int(Arr_len / 256) Then
+            If Arr_receive(0) = Header And Arr_receive(1) = PcID And Arr_receive(2) = Arr_Recv_len Mod 256 And Arr_receive(3) = Int(Arr_Recv_len / 256) Then
                 If Arr_receive(4) = MOM200 And Arr_receive(5) = command And Arr_receive(6) = PacketNumber And Arr_receive(10) = Terminator Then
                     CheckSum = 0
                     For count = 5 To 8
