@@ -50,7 +50,7 @@ Public Class ConnMOM200
     ''' Blocks the calling thread, at most FrameReceiveTime ms for the first bytes and then until
     ''' 300 ms pass with no new byte. It only waits and never reads.
     ''' </summary>
-    Private Sub Waite_Receive_SBytes(ByRef FrameReceiveTime As Integer)
+    Private Sub Wait_Receive_Bytes(ByRef FrameReceiveTime As Integer)
         Dim ts As Double = Date.UtcNow.Ticks / TimeSpan.TicksPerMillisecond
 
         Do
@@ -106,7 +106,7 @@ Public Class ConnMOM200
         'sending commad
         SP.Write(Arr_Send, 0, FrameSend_len)
 
-        Waite_Receive_SBytes(2000)
+        Wait_Receive_Bytes(2000)
 
         'check receiving data
         If SP.BytesToRead >= Arr_Recv_len Then
@@ -160,7 +160,7 @@ Public Class ConnMOM200
 
         'sending commad
         SP.Write(Arr_Send, 0, FrameSend_len)
-        Waite_Receive_SBytes(4000)
+        Wait_Receive_Bytes(4000)
         'check receiving data
         If SP.BytesToRead >= 9 Then
             ReDim Arr_receive(SP.BytesToRead)
@@ -469,7 +469,7 @@ Public Class ConnMOM200
             'sending commad
             SP.Write(Arr_Send, 0, FrameSend_len)
 
-            Waite_Receive_SBytes(2000)
+            Wait_Receive_Bytes(2000)
 
             'check receiving data
             If SP.BytesToRead >= Arr_Recv_len Then
