@@ -218,8 +218,7 @@ Public Class ConnMOM200
         Dim fileName = folderPath & "ValueFile_" & Format(Now.Year, "0000") & Format(Now.Month, "00") & Format(Now.Day, "00") & "_" & Format(Now.Hour, "00") & Format(Now.Minute, "00") & Format(Now.Second, "00") & ".txt"
         'declaing and creating file
         If (Not File.Exists(fileName)) Then
-            Dim MyFile As FileStream = File.Create(fileName)
-            MyFile.Close()
+            File.Create(fileName).Close()
         End If
         Dim outFile As TextWriter = File.AppendText(fileName)
 
@@ -305,7 +304,7 @@ Public Class ConnMOM200
             outFile.WriteLine("++++++++++++++++++++++++++")
         Next
         outFile.Close()
-        MsgBox(":اطلاعات مقدار اهم خوانده شد، در مسیر" & vbCr & fileName.ToString, MsgBoxStyle.OkOnly, "MOM200+")
+        MsgBox(":اطلاعات مقدار اهم خوانده شد، در مسیر" & vbCr & fileName, MsgBoxStyle.OkOnly, "MOM200+")
     End Sub
 
     Private Sub receive_CurveOHM()
@@ -320,8 +319,7 @@ Public Class ConnMOM200
         Dim fileName = folderPath & "CurveFile_" & Format(Now.Year, "0000") & Format(Now.Month, "00") & Format(Now.Day, "00") & "_" & Format(Now.Hour, "00") & Format(Now.Minute, "00") & Format(Now.Second, "00") & ".txt"
         'declaing and creating file
         If (Not File.Exists(fileName)) Then
-            Dim MyFile As FileStream = File.Create(fileName)
-            MyFile.Close()
+            File.Create(fileName).Close()
         End If
         Dim outFile As TextWriter = File.AppendText(fileName)
 
@@ -439,7 +437,7 @@ Public Class ConnMOM200
             outFile.WriteLine("++++++++++++++++++++++++++")
         Next
         outFile.Close()
-        MsgBox(" :اطلاعات منحنی اهم خوانده شد،در مسیر" & vbCr & fileName.ToString, MsgBoxStyle.OkOnly, "MOM200+")
+        MsgBox(" :اطلاعات منحنی اهم خوانده شد،در مسیر" & vbCr & fileName, MsgBoxStyle.OkOnly, "MOM200+")
     End Sub
 #End Region
 
