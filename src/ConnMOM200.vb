@@ -4,7 +4,6 @@ Imports System.IO.Ports
 Public Class ConnMOM200
 #Region "variables"
     'constant values defined in ICD
-#Region "Variables"
     ''' <summary>
     ''' Frames both ways are: header, destination, length low and high, source, command, packet
     ''' number, payload, XOR checksum, terminator. Requests use MOM200 as destination and PcID as
@@ -35,7 +34,6 @@ Public Class ConnMOM200
     Dim SP As New SerialPort
     Dim Arr_receive() As Byte
     Dim Arr_Send() As Byte
-#End Region
 #End Region
 
 #Region "Port Error Massage"
