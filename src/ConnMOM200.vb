@@ -36,7 +36,7 @@ Public Class ConnMOM200
     Dim Arr_Send() As Byte
 #End Region
 
-#Region "Port Error Massage"
+#Region "Port Error Message"
     Public Enum Error_Port
         ErrNone_SerialPort = 0
         ErrAccess_SerialPort = 50
