@@ -533,8 +533,6 @@ Public Class ConnMOM200
             LBLClose.Visible = True
             LBLOpen1.Visible = False
             LBLOpen2.Visible = False
-
-            LBLClose.Visible = True
         End If
     End Sub
 
